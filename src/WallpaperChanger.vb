@@ -41,6 +41,7 @@ Public Class WallpaperChanger
     End Sub
 
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        sysTray.Dispose()
         Application.Exit()
     End Sub
     Private Sub AutoUpdate()
