@@ -330,10 +330,9 @@ Public Class JobTests
         Form.tsmiShuffle.PerformClick()
         Form.tsmiEnableDisable.PerformClick()
         Form.tsmiFit.PerformClick()
-        File.WriteAllText(Path.Combine(Path.GetTempPath(), "chosen-folder"), Folder)
     End Sub
     Private Shared Sub RestartJob()
-        Folder = File.ReadAllText(Path.Combine(Path.GetTempPath(), "chosen-folder"))
+        Folder = Settings.Default.WallpaperLocation
         Restart()
         Check(Form.tsmiWallpapers.Text = "Wallpapers: 2", "folder")
         Check(Form.sysTimer.Interval = 5000 AndAlso Form.tsmiSetChangeInterval.Text = "Change Interval: 5", "interval")
