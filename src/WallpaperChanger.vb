@@ -36,8 +36,9 @@ Public Class WallpaperChanger
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim bRect As New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
-        Dim rectPen As New Pen(Color.FromArgb(&H40, &H40, &H40), 1)
-        e.Graphics.DrawRectangle(rectPen, bRect)
+        Using rectPen As New Pen(Color.FromArgb(&H40, &H40, &H40), 1)
+            e.Graphics.DrawRectangle(rectPen, bRect)
+        End Using
     End Sub
 
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
@@ -68,7 +69,6 @@ Public Class WallpaperChanger
             End Using
         Catch AutoUpdateException As Exception
             MessageBox.Show(AutoUpdateException.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Application.Exit()
         End Try
     End Sub
 

@@ -128,7 +128,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub ANewerServedVersionStartsAutoUpdateAndExits()
+    Public Sub ANewerServedVersionStartsAutoUpdateAndExitsAndAFailedCheckCarriesOn()
         Dim served As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/updates/Wallpaper Changer.txt")
         Dim own As String = File.ReadAllText(served)
         File.WriteAllText(served, "99.0.0.0")
@@ -136,6 +136,13 @@ Public Class JobTests
             InProgramDomain(AddressOf UpdateJob)
         Finally
             File.WriteAllText(served, own)
+        End Try
+        Dim proxy As String = Environment.GetEnvironmentVariable("http_proxy")
+        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:1")   ' no server: the check fails
+        Try
+            InProgramDomain(AddressOf OfflineJob)
+        Finally
+            Environment.SetEnvironmentVariable("http_proxy", proxy)
         End Try
     End Sub
     Private Shared Sub UpdateJob()
@@ -145,6 +152,13 @@ Public Class JobTests
         End Try
         Check(WaitFor(Function() Record().Contains("update Wallpaper Changer http://updates.example/downloads/Wallpaper%20Changer.zip")), "no update: " & String.Join(";", Record()))
         Check(Form.IsDisposed, "still open")
+    End Sub
+    Private Shared Sub OfflineJob()
+        AnswerDialogs()
+        Start(Sub(s) s.EnableDisableToggle = False, "a.png")
+        Check(MessagesSeen = 1 AndAlso Not Form.IsDisposed, MessagesSeen & " messages, disposed: " & Form.IsDisposed)
+        DoubleClickTray()
+        Check(Record().SequenceEqual(WallpapersSet("a.png")), String.Join(";", Record()))
     End Sub
 
     <Fact>
