@@ -11,8 +11,8 @@ Public Class WallpaperChanger
 
     Private Declare Auto Function SystemParametersInfo Lib "user32.dll" (ByVal uAction As Integer, _
     ByVal uParam As Integer, _
-    ByVal INIUpdate As String, _
-    ByVal INISend As Integer) As Integer
+    ByVal pvParam As String, _
+    ByVal fWinIni As Integer) As Integer
 
     'Load Names of Values and Booleans to be changed in INI file and update change instantly
     'see http://msdn.microsoft.com/en-us/library/windows/desktop/ms724947(v=vs.85).aspx
