@@ -17,6 +17,6 @@ Public Class NaturalStringComparer
     Public Function Compare(ByVal psz1 As String, _
                             ByVal psz2 As String) As Integer _
                                 Implements IComparer(Of String).Compare
-        Return (StrCmpLogicalW(psz1, psz2))
+        Return StrCmpLogicalW(psz1, psz2)
     End Function
 End Class

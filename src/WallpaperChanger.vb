@@ -161,10 +161,10 @@ Public Class WallpaperChanger
                 WallPosition = 0
             End If
             Try
-                SystemParametersInfo(uActionSetWallpaper, 0, FolderLocation & "\" & arrWallpapers(WallPosition).ToString, UpdateINI Or SendINIChange)
-                arrViewed.Add(arrWallpapers(WallPosition).ToString)
-                CurrentWallpaper = arrWallpapers(WallPosition).ToString
-                tscbHistory.Items.Insert(0, arrWallpapers(WallPosition).ToString)
+                SystemParametersInfo(uActionSetWallpaper, 0, FolderLocation & "\" & arrWallpapers(WallPosition), UpdateINI Or SendINIChange)
+                arrViewed.Add(arrWallpapers(WallPosition))
+                CurrentWallpaper = arrWallpapers(WallPosition)
+                tscbHistory.Items.Insert(0, arrWallpapers(WallPosition))
                 If tscbHistory.Items.Count > tscbWallpapers.Items.Count Then
                     tscbHistory.Items.RemoveAt(tscbHistory.Items.Count - 1)
                 End If
@@ -298,10 +298,10 @@ Public Class WallpaperChanger
             WallPosition = 0
         End If
         Try
-            SystemParametersInfo(uActionSetWallpaper, 0, FolderLocation & "\" & arrWallpapers(WallPosition).ToString, UpdateINI Or SendINIChange)
-            arrViewed.Add(arrWallpapers(WallPosition).ToString)
-            CurrentWallpaper = arrWallpapers(WallPosition).ToString
-            tscbHistory.Items.Insert(0, arrWallpapers(WallPosition).ToString)
+            SystemParametersInfo(uActionSetWallpaper, 0, FolderLocation & "\" & arrWallpapers(WallPosition), UpdateINI Or SendINIChange)
+            arrViewed.Add(arrWallpapers(WallPosition))
+            CurrentWallpaper = arrWallpapers(WallPosition)
+            tscbHistory.Items.Insert(0, arrWallpapers(WallPosition))
             If tscbHistory.Items.Count > tscbWallpapers.Items.Count Then
                 tscbHistory.Items.RemoveAt(tscbHistory.Items.Count - 1)
             End If
